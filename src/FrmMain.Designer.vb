@@ -173,6 +173,7 @@ Partial Class FrmMain
         Me.dgvTagItems.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
         DataGridViewCellStyle3.Font = New System.Drawing.Font(FONT_NAME, 20.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.dgvTagItems.RowsDefaultCellStyle = DataGridViewCellStyle3
+        Me.dgvTagItems.RowTemplate.Height = 40
         Me.dgvTagItems.ScrollBars = System.Windows.Forms.ScrollBars.Horizontal
         Me.dgvTagItems.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgvTagItems.Size = New System.Drawing.Size(724, 279)

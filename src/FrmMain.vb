@@ -22,7 +22,7 @@ Partial Public Class FrmMain
     Protected Shared mTagMgr As TagManager
     Protected numTagsRead As Integer
 
-    Private mAntIdToLineNum As Dictionary(Of String, String)
+    Private mAntIdToLineNum As New Dictionary(Of String, String)
     Private mCoreClient As CoreClientControl
     Private isAuthed As Boolean
     ''' <summary>
@@ -45,8 +45,8 @@ Partial Public Class FrmMain
     ''' <summary>
     ''' These two lists are parallel by index and are read together by the print handler.
     ''' </summary>
-    Private arList As List(Of LLRPControl.TagActivity)
-    Private ts_List As List(Of Date)
+    Private arList As New List(Of LLRPControl.TagActivity)
+    Private ts_List As New List(Of Date)
 #End Region
 
 #Region " Module scope constants "
@@ -69,6 +69,7 @@ Partial Public Class FrmMain
         RestoreWindowState()
 
         'Setup the event logger
+        elog = New EventLog(EVENTLOGGER_LOGNAME, ".", EVENTLOGGER_SOURCE)
 
         AppLogger.Add(New WindowsEventLogLogger(LogLevel.Debugging, EVENTLOGGER_LOGNAME, EVENTLOGGER_SOURCE))
 
@@ -121,6 +122,7 @@ Partial Public Class FrmMain
 
     Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
         MyBase.OnFormClosing(e)
+        SaveWindowState()
 
         ' The core client is shut down before the reader, and each shutdown can block for up to
         ' 4.5 s.
@@ -277,7 +279,7 @@ Partial Public Class FrmMain
                 ' New rows are inserted at index 0, so rows from index Max_Tags_On_Screen onward
                 ' are the oldest. Shrinking from 30 rows to a limit of 20 removes 10 of them.
                 If oldMaxTags > App.Configuration.Max_Tags_On_Screen Then
-                    While dgvTagItems.Rows.Count <> App.Configuration.Max_Tags_On_Screen
+                    While dgvTagItems.Rows.Count > App.Configuration.Max_Tags_On_Screen
                         dgvTagItems.Rows.RemoveAt(App.Configuration.Max_Tags_On_Screen)
                     End While
                     ' The scrollbar maximum is kept at the row count plus 3 wherever rows change.
