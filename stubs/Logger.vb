@@ -52,14 +52,16 @@ Namespace RenleTro.Logger
     Public Class FileLogger
         Inherits LoggerBase
 
+        Private ReadOnly mLogFile As String = Path.Combine(Support.PathHelpers.GetAppDataPath(), "MalfunctionJunction.log")
+
         Public Sub New(level As LogLevel)
             MyBase.New(level)
+            Directory.CreateDirectory(Support.PathHelpers.GetAppDataPath())
             Write(level, "Log started at level " & level.ToString())
         End Sub
 
         Public Overrides Sub Write(level As LogLevel, message As String)
-            Directory.CreateDirectory(Support.PathHelpers.GetAppDataPath())
-            File.AppendAllText(Path.Combine(Support.PathHelpers.GetAppDataPath(), "MalfunctionJunction.log"),
+            File.AppendAllText(mLogFile,
                                String.Format("{0:yyyy-MM-dd HH:mm:ss.fff} {1}: {2}{3}", Date.Now, level, message, Environment.NewLine))
         End Sub
     End Class
