@@ -280,8 +280,8 @@ Public Class AppConfig
             RFID_Session = OriginalRFID_Session
             RFID_ROSpecTriggerDuration = OriginalRFID_ROSpecTriggerDuration
 
-            ' The count is kept as a three-character string, not a number, so code that reads it
-            ' must parse it.
+            ' The time of day at which the count resets, compared as text with "HH:mm" on the
+            ' 24-hour clock. "000" sorts before every such time, so the count resets at midnight.
             Time_Reset_Count = OriginalTime_Reset_Count                     'We have no tags read when we start
             Tags_Read_Count = OriginalTags_Read_Count
             Previous_Time_Interval = OriginalPrevious_Time_Internal         'Reset the tag timer on start

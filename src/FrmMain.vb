@@ -157,6 +157,9 @@ Partial Public Class FrmMain
         ' If the reader is not both connected and running, it is dropped here, and cmsMenu_Closed
         ' builds a new one when the menu closes.
         If mRFIDCtrl.IsConnected = False Or mRFIDCtrl.IsRunning = False Then
+            RemoveHandler mRFIDCtrl.ConnectionStatusChanged, AddressOf mRFIDCtrl_ConnectionStatusChanged
+            RemoveHandler mRFIDCtrl.StatusChange, AddressOf mRFIDCtrl_StatusChange
+            RemoveHandler mRFIDCtrl.TagsObserved, AddressOf mRFIDCtrl_TagsObserved
             mRFIDCtrl.Shutdown()
             mRFIDCtrl = Nothing
         End If
@@ -182,6 +185,7 @@ Partial Public Class FrmMain
             If printDialog.ShowDialog = DialogResult.OK Then
                 PrintFont = New Drawing.Font("Courier New", 10)
                 printDoc.PrinterSettings = printDialog.PrinterSettings
+                RemoveHandler printDoc.PrintPage, AddressOf Me.fn_print_window_eq
                 AddHandler printDoc.PrintPage, AddressOf Me.fn_print_window_eq
                 printDoc.Print()
             End If
@@ -198,7 +202,7 @@ Partial Public Class FrmMain
         Dim nLineHeight As Double = e.MarginBounds.Left
         Dim nCurrentY As Double = e.MarginBounds.Top
         Dim strData As String = ""
-        Dim MorePagesToPrint As Boolean = True
+        Dim MorePagesToPrint As Boolean = nStartingPrintPosition < arList.Count
         Dim bHasFinished As Boolean = False
 
         ' Print the header 
@@ -214,7 +218,7 @@ Partial Public Class FrmMain
         ' Calculate the number of lines per page. 
         intLine = e.MarginBounds.Height / PrintFont.GetHeight(e.Graphics)
         ' Print each line of the file. 
-        While nLineCounter < intLine
+        While nLineCounter < intLine And MorePagesToPrint
             ' arList and ts_List are read by the same index, so they must be kept the same length;
             ' they are always cleared together.
             strData = String.Format(SCAN_FORMAT_STRING,
@@ -494,11 +498,13 @@ Partial Public Class FrmMain
                         bCheckStatus = True
                     Else
                         MessageBox.Show("Sorry, Incorrect Password.  Try Again.", "Incorrect Password", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        DisconnectReader()
                         ConnectReader()
                     End If
                 Else
                     'they don't have the password - just close out. 
                     Cancelled = True
+                    DisconnectReader()
                     ConnectReader()
                 End If
             End Using
@@ -513,8 +519,8 @@ Partial Public Class FrmMain
 #Region "Tag Reset Logic"
     Private Sub ResetCountCheck()
 
-        Dim currentDate As String = (Date.Now.ToString("dd/MM/yyyy hh:mm tt"))
-        Dim previousDate As String = (App.Configuration.Previous_Time_Interval.ToString("dd/MM/yyyy hh:mm tt"))
+        Dim currentDate As String = (Date.Now.ToString("HH:mm"))
+        Dim previousDate As String = (App.Configuration.Previous_Time_Interval.ToString("HH:mm"))
         ' Previous_Time_Interval is restamped at the end of every call. With the one-minute timer,
         ' the previous and current stamps therefore bracket roughly the last minute, and a reset
         ' time inside that window clears the count.

@@ -22,6 +22,9 @@ Public Class OptionsTests
                                                                       End Sub)
                 form.mnuOptions.PerformClick()
                 Assert.True(refused)
+                ' The reader is restarted on a new connection, and the old one is shut down.
+                Assert.True(WaitFor(Function() reader.Connections = 2))
+                Assert.True(WaitFor(Function() reader.ClosedByStation(0)), "the old reader connection was left open")
 
                 EditOptions(Sub(c) c.StationName = "Dock 9", Function(f) f.btnCancel)
                 form.mnuOptions.PerformClick()

@@ -96,6 +96,7 @@ Friend Class FakeReader
 
     Private ReadOnly mListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
     Private mWriter As StreamWriter
+    Private ReadOnly mClients As New List(Of Net.Sockets.TcpClient)
     Public Connections As Integer
 
     Public Sub New(Optional key As String = "KEY-1")
@@ -108,6 +109,9 @@ Friend Class FakeReader
                         Dim writer As New StreamWriter(client.GetStream()) With {.AutoFlush = True, .NewLine = vbLf}
                         writer.WriteLine(key)
                         mWriter = writer
+                        SyncLock mClients
+                            mClients.Add(client)
+                        End SyncLock
                         Threading.Interlocked.Increment(Connections)
                     End While
                 Catch ex As Exception
@@ -121,6 +125,14 @@ Friend Class FakeReader
             Return DirectCast(mListener.LocalEndpoint, Net.IPEndPoint).Port
         End Get
     End Property
+
+    ''' <summary>True once the station has closed its connection number index (0 is the first).</summary>
+    Public Function ClosedByStation(index As Integer) As Boolean
+        SyncLock mClients
+            Dim socket As Net.Sockets.Socket = mClients(index).Client
+            Return socket.Poll(0, Net.Sockets.SelectMode.SelectRead) AndAlso socket.Available = 0
+        End SyncLock
+    End Function
 
     Public Sub Send(ParamArray lines As String())
         For Each line As String In lines
