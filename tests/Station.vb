@@ -97,7 +97,6 @@ Friend Class FakeReader
     Private ReadOnly mListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
     Private mWriter As StreamWriter
     Private ReadOnly mClients As New List(Of Net.Sockets.TcpClient)
-    Public Connections As Integer
 
     Public Sub New(Optional key As String = "KEY-1")
         mListener.Start()
@@ -112,7 +111,6 @@ Friend Class FakeReader
                         SyncLock mClients
                             mClients.Add(client)
                         End SyncLock
-                        Threading.Interlocked.Increment(Connections)
                     End While
                 Catch ex As Exception
                 End Try
@@ -123,6 +121,15 @@ Friend Class FakeReader
     Public ReadOnly Property Port As Integer
         Get
             Return DirectCast(mListener.LocalEndpoint, Net.IPEndPoint).Port
+        End Get
+    End Property
+
+    ''' <summary>How many connections the station has opened.</summary>
+    Public ReadOnly Property Connections As Integer
+        Get
+            SyncLock mClients
+                Return mClients.Count
+            End SyncLock
         End Get
     End Property
 
