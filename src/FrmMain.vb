@@ -24,12 +24,12 @@ Partial Public Class FrmMain
 
     Private mAntIdToLineNum As New Dictionary(Of String, String)
     Private mCoreClient As CoreClientControl
-    Private isAuthed As Boolean
+    Private isCoreConnected As Boolean
     ''' <summary>
     ''' True when the last core authentication response carried no error. It gates tag handling and
     ''' the immediate EnableRead.
     ''' </summary>
-    Private FlagCoreAuthLoss As Boolean
+    Private isCoreAuthenticated As Boolean
     Private tagViewRW As Boolean
     Private curTagSIze As Single
 
@@ -196,10 +196,9 @@ Partial Public Class FrmMain
     End Sub
 
     Private Sub fn_print_window_eq(ByVal sender As Object, ByVal e As Drawing.Printing.PrintPageEventArgs)
-        Dim intLine As Double = 0
+        Dim nLinesPerPage As Double = 0
         Dim nLineCounter As Integer = 0
-        ' This holds the left margin and is passed as the x position of every line.
-        Dim nLineHeight As Double = e.MarginBounds.Left
+        Dim nLeftMargin As Double = e.MarginBounds.Left
         Dim nCurrentY As Double = e.MarginBounds.Top
         Dim strData As String = ""
         Dim MorePagesToPrint As Boolean = nStartingPrintPosition < arList.Count
@@ -210,15 +209,15 @@ Partial Public Class FrmMain
             ' The header is printed only on the first page, because the flag stays set for later
             ' pages of the same job.
             nCurrentY = e.MarginBounds.Top + (nLineCounter * PrintFont.GetHeight(e.Graphics))
-            e.Graphics.DrawString(CONST_SCAN_HEADER_ROW, PrintFont, Brushes.Black, nLineHeight, nCurrentY, New StringFormat())
+            e.Graphics.DrawString(CONST_SCAN_HEADER_ROW, PrintFont, Brushes.Black, nLeftMargin, nCurrentY, New StringFormat())
             mflgPrintInProgress = True
             bHasFinished = True
             nLineCounter = nLineCounter + 1
         End If
         ' Calculate the number of lines per page. 
-        intLine = e.MarginBounds.Height / PrintFont.GetHeight(e.Graphics)
+        nLinesPerPage = e.MarginBounds.Height / PrintFont.GetHeight(e.Graphics)
         ' Print each line of the file. 
-        While nLineCounter < intLine And MorePagesToPrint
+        While nLineCounter < nLinesPerPage And MorePagesToPrint
             ' arList and ts_List are read by the same index, so they must be kept the same length;
             ' they are always cleared together.
             strData = String.Format(SCAN_FORMAT_STRING,
@@ -227,7 +226,7 @@ Partial Public Class FrmMain
                             ts_List(nStartingPrintPosition))
 
             nCurrentY = e.MarginBounds.Top + (nLineCounter * PrintFont.GetHeight(e.Graphics))
-            e.Graphics.DrawString(strData, PrintFont, Brushes.Black, nLineHeight, nCurrentY, New StringFormat())
+            e.Graphics.DrawString(strData, PrintFont, Brushes.Black, nLeftMargin, nCurrentY, New StringFormat())
             nLineCounter += 1
             nStartingPrintPosition += 1
             If bHasFinished Then
@@ -260,12 +259,12 @@ Partial Public Class FrmMain
             ' not report this as a reader error.
             mReaderCanError = False
             Dim tmpPass As String = App.Configuration.InstalledResourceCode
-            Dim Cancelled As Boolean
-            Dim bTmpPass As Boolean = False
+            Dim passwordAccepted As Boolean
+            Dim cancelled As Boolean = False
             ' The return value is True only on a password match. Any other result, including a
             ' cancelled dialog, leaves the method here.
-            Cancelled = CheckPasswordEntry(tmpPass, bTmpPass)
-            If Cancelled = False Then
+            passwordAccepted = CheckPasswordEntry(tmpPass, cancelled)
+            If passwordAccepted = False Then
                 Exit Sub
             End If
 
@@ -273,7 +272,7 @@ Partial Public Class FrmMain
 
             ' At this point the first argument is always False and mRFIDCtrl is Nothing, because
             ' both follow from the two steps above.
-            Using FormConfig As New FrmOptions(Not Cancelled, mRFIDCtrl)
+            Using FormConfig As New FrmOptions(Not passwordAccepted, mRFIDCtrl)
                 Dim oldCoreURL As String = App.Configuration.CoreEndPointName
                 Dim OldStationName As String = App.Configuration.StationName
                 Dim oldMaxTags As Integer = App.Configuration.Max_Tags_On_Screen
@@ -519,13 +518,13 @@ Partial Public Class FrmMain
 #Region "Tag Reset Logic"
     Private Sub ResetCountCheck()
 
-        Dim currentDate As String = (Date.Now.ToString("HH:mm"))
-        Dim previousDate As String = (App.Configuration.Previous_Time_Interval.ToString("HH:mm"))
+        Dim currentTime As String = (Date.Now.ToString("HH:mm"))
+        Dim previousTime As String = (App.Configuration.Previous_Time_Interval.ToString("HH:mm"))
         ' Previous_Time_Interval is restamped at the end of every call. With the one-minute timer,
         ' the previous and current stamps therefore bracket roughly the last minute, and a reset
         ' time inside that window clears the count.
-        If App.Configuration.Time_Reset_Count >= previousDate And
-            App.Configuration.Time_Reset_Count <= currentDate And
+        If App.Configuration.Time_Reset_Count >= previousTime And
+            App.Configuration.Time_Reset_Count <= currentTime And
                 tagViewRW = False Then
             numTagsRead = 0
             lblTagCount.Text = String.Format(lblTagCount.Tag.ToString, numTagsRead)
@@ -540,9 +539,9 @@ Partial Public Class FrmMain
             ' tagViewRW stays True after a reset so that the next tick does not clear again. The
             ' Else branch releases it.
             tagViewRW = True
-        ElseIf App.Configuration.Time_Reset_Count <= previousDate And
-            App.Configuration.Time_Reset_Count <= currentDate And
-                currentDate < previousDate Then
+        ElseIf App.Configuration.Time_Reset_Count <= previousTime And
+            App.Configuration.Time_Reset_Count <= currentTime And
+                currentTime < previousTime Then
             numTagsRead = 0
             lblTagCount.Text = String.Format(lblTagCount.Tag.ToString, numTagsRead)
             lblTagCount.Left = Me.Width / 2 - lblTagCount.Width / 2
@@ -632,7 +631,7 @@ Partial Public Class FrmMain
         ' Reads are enabled immediately only when core authentication has already succeeded and
         ' the core label shows CORE_LIVE. Otherwise EnableRead is issued later from
         ' mCoreClient_AuthenticationChanged.
-        If FlagCoreAuthLoss And lblCoreStatus.Text = CORE_LIVE Then
+        If isCoreAuthenticated And lblCoreStatus.Text = CORE_LIVE Then
             mRFIDCtrl.EnableRead(LLRPControl.CtrlEventId.EnableRead)
         End If
 
@@ -752,18 +751,18 @@ Partial Public Class FrmMain
             AppLogger.LogMsg(LogLevel.Exception, "MfrCtrl_ConnectionStatusChanged: Exception {0}", ex.Message + MESSAGE_SEPARATOR + ex.ToString)
         End Try
     End Sub
-    Private Sub mRFIDCtrl_StatusChange(MfrCtrl As LLRPControl, strState As LLRPControl.CtrlState)
+    Private Sub mRFIDCtrl_StatusChange(MfrCtrl As LLRPControl, newState As LLRPControl.CtrlState)
 
         Dim ConnectStatus As Boolean
 
         Try
             If Me.InvokeRequired Then
                 Me.BeginInvoke(New LLRPControl.StatusChangeDelegate(AddressOf mRFIDCtrl_StatusChange),
-                               New Object() {MfrCtrl, strState})
+                               New Object() {MfrCtrl, newState})
             Else
                 ConnectStatus = mRFIDCtrl.IsConnected
 
-                RFIDCtrlState = strState
+                RFIDCtrlState = newState
 
                 ' Same cleanup as on closing: only processes of this name with an empty main
                 ' window title are ended.
@@ -809,11 +808,11 @@ Partial Public Class FrmMain
 
             Else
                 Dim tTag As TAG128SHIPPING = Nothing
-                ' Tags are handled only while FlagCoreAuthLoss is True, which
+                ' Tags are handled only while isCoreAuthenticated is True, which
                 ' mCoreClient_AuthenticationChanged sets when the core's last authentication
                 ' response carried no error. Reads arriving before that are dropped without being
                 ' counted.
-                If (listTagActivity.Count > 0) And Me.FlagCoreAuthLoss Then
+                If (listTagActivity.Count > 0) And Me.isCoreAuthenticated Then
                     For Each ota As LLRPControl.TagActivity In listTagActivity
 
                         ' nStep is reset for each tag and records the last stage reached. The
@@ -1034,14 +1033,14 @@ Partial Public Class FrmMain
                 AppLogger.LogMsg(LogLevel.Debugging, "AuthenticationChanged.  AuthOp: IsAuthenticated = {0}",
                                  e.ErrMsg.ToString)
 
-                If Not isAuthed Then
+                If Not isCoreConnected Then
                     e.ErrMsg += "  IS_AUTHED is entered from PREVIOUS CORE TEST."
                 End If
 
                 ' This flag is the gate checked in mRFIDCtrl_TagsObserved and ConnectReader.
-                FlagCoreAuthLoss = Not e.IsError
+                isCoreAuthenticated = Not e.IsError
 
-                If FlagCoreAuthLoss Then
+                If isCoreAuthenticated Then
                     lblCoreStatus.Text = String.Format(lblCoreStatus.Tag.ToString, "Reader CONNECTED OK")
                     lblCoreStatus.BackColor = Color.LimeGreen
                     lblCoreStatus.ForeColor = Color.Black
@@ -1075,9 +1074,9 @@ Partial Public Class FrmMain
             Else
                 AppLogger.LogMsg(LogLevel.Debugging, "mCoreClient_ConnectionStatusChanged.  IsConnected = {0}", e.ToString)
 
-                ' In this form, isAuthed only affects the note appended to the message in
+                ' In this form, isCoreConnected only affects the note appended to the message in
                 ' mCoreClient_AuthenticationChanged.
-                isAuthed = e
+                isCoreConnected = e
             End If
 
         Catch ex As Exception

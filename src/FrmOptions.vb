@@ -6,7 +6,7 @@ Imports RenleTro.RFID.Impinj
 ''' </summary>
 Partial Public Class FrmOptions
 
-    Public Sub New(notCancelled As Boolean, rfidCtrl As LLRPControl)
+    Public Sub New(passwordRejected As Boolean, rfidCtrl As LLRPControl)
         InitializeComponent()
         pgSettings.SelectedObject = App.Configuration
     End Sub
