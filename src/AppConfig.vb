@@ -78,7 +78,7 @@ Public Class AppConfig
     ''' A Date literal with only a time has the date part of the first day of year 1, so this is
     ''' noon on that day, not noon today.
     ''' </summary>
-    Private Const OriginalPrevious_Time_Internal As Date = #12:00:00 PM#  'Dont change
+    Private Const OriginalPrevious_Time_Interval As Date = #12:00:00 PM#  'Dont change
     Private Const OriginalMsg_Warning_Interval As Integer = 5   'Inverval to display warning and reset reader
     Private Const OriginalMax_Tags_On_Screen As Integer = 10    'Max qty of tags before we start cropping
     Private Const OriginalView_Font_Size As String = "Medium"   'Font size to display tag num
@@ -284,7 +284,7 @@ Public Class AppConfig
             ' 24-hour clock. "000" sorts before every such time, so the count resets at midnight.
             Time_Reset_Count = OriginalTime_Reset_Count                     'We have no tags read when we start
             Tags_Read_Count = OriginalTags_Read_Count
-            Previous_Time_Interval = OriginalPrevious_Time_Internal         'Reset the tag timer on start
+            Previous_Time_Interval = OriginalPrevious_Time_Interval         'Reset the tag timer on start
             Msg_Warning_Interval = OriginalMsg_Warning_Interval             'Set the time before a reader is considered faulted
             Max_Tags_On_Screen = OriginalMax_Tags_On_Screen                 'Set the maximes we can have on the screen
             View_Font_Size = OriginalView_Font_Size                         'Set the size of the font used in the list

@@ -35,7 +35,7 @@ Public Module Constants
     Public Const RFID_MAXMILLER As String = "MaxMiller"
     Public Const RFID_AutoSet As String = "AutoSet"
     Public Const RFID_AutoSET_STATIC As String = "AutoSet_Static"
-    Public Const RFID_AutSet_Static_Fast As String = "AutoSet_Static_Fast"
+    Public Const RFID_AutoSet_Static_Fast As String = "AutoSet_Static_Fast"
     Public Const RFID_AUTOSET_STATIC_DRM As String = "AutoSet_Static_DRM"
 
     ' Search modes

@@ -30,8 +30,8 @@ Partial Public Class FrmMain
     ''' the immediate EnableRead.
     ''' </summary>
     Private isCoreAuthenticated As Boolean
-    Private tagViewRW As Boolean
-    Private curTagSIze As Single
+    Private countWasReset As Boolean
+    Private curTagSize As Single
 
     Public Const EVENTLOGGER_SOURCE As String = "Syritec.ScanningStations"
     Public Const EVENTLOGGER_LOGNAME As String = "Syritec"
@@ -98,13 +98,13 @@ Partial Public Class FrmMain
         ' back to 18. The same table appears in mnuOptions_Click, and the two must stay in step.
         Select Case App.Configuration.View_Font_Size
             Case VIEW_SMALL
-                curTagSIze = 14
+                curTagSize = 14
             Case VIEW_MED
-                curTagSIze = 18
+                curTagSize = 18
             Case VIEW_LARGE
-                curTagSIze = 22
+                curTagSize = 22
             Case Else
-                curTagSIze = 18
+                curTagSize = 18
         End Select
         dgvTagItems.Columns(4).HeaderCell.Style.Font = New System.Drawing.Font(FONT_NAME, 14, FontStyle.Bold)
         ' The warning is armed only when all four antennas still carry DEFAULT_LINE_NUM. Its
@@ -127,7 +127,7 @@ Partial Public Class FrmMain
         ' The core client is shut down before the reader, and each shutdown can block for up to
         ' 4.5 s.
         DisconnectCoreClient()
-        RemoveHandler printDoc.PrintPage, AddressOf Me.fn_print_window_eq
+        RemoveHandler printDoc.PrintPage, AddressOf Me.printDoc_PrintPage
         mTagMgr = Nothing
         DisconnectReader()
         ' Only processes of this name whose main window title is empty are ended. A process whose
@@ -185,8 +185,8 @@ Partial Public Class FrmMain
             If printDialog.ShowDialog = DialogResult.OK Then
                 PrintFont = New Drawing.Font("Courier New", 10)
                 printDoc.PrinterSettings = printDialog.PrinterSettings
-                RemoveHandler printDoc.PrintPage, AddressOf Me.fn_print_window_eq
-                AddHandler printDoc.PrintPage, AddressOf Me.fn_print_window_eq
+                RemoveHandler printDoc.PrintPage, AddressOf Me.printDoc_PrintPage
+                AddHandler printDoc.PrintPage, AddressOf Me.printDoc_PrintPage
                 printDoc.Print()
             End If
             mflgPrintInProgress = False
@@ -195,7 +195,7 @@ Partial Public Class FrmMain
         End Try
     End Sub
 
-    Private Sub fn_print_window_eq(ByVal sender As Object, ByVal e As Drawing.Printing.PrintPageEventArgs)
+    Private Sub printDoc_PrintPage(ByVal sender As Object, ByVal e As Drawing.Printing.PrintPageEventArgs)
         Dim nLinesPerPage As Double = 0
         Dim nLineCounter As Integer = 0
         Dim nLeftMargin As Double = e.MarginBounds.Left
@@ -319,13 +319,13 @@ Partial Public Class FrmMain
 
                 Select Case App.Configuration.View_Font_Size
                     Case VIEW_SMALL
-                        curTagSIze = 14
+                        curTagSize = 14
                     Case VIEW_MED
-                        curTagSIze = 18
+                        curTagSize = 18
                     Case VIEW_LARGE
-                        curTagSIze = 22
+                        curTagSize = 22
                     Case Else
-                        curTagSIze = 18
+                        curTagSize = 18
                 End Select
                 ' This clears and reapplies all four antenna settings on the controller just
                 ' created.
@@ -525,7 +525,7 @@ Partial Public Class FrmMain
         ' time inside that window clears the count.
         If App.Configuration.Time_Reset_Count >= previousTime And
             App.Configuration.Time_Reset_Count <= currentTime And
-                tagViewRW = False Then
+                countWasReset = False Then
             numTagsRead = 0
             lblTagCount.Text = String.Format(lblTagCount.Tag.ToString, numTagsRead)
             lblTagCount.Left = Me.Width / 2 - lblTagCount.Width / 2
@@ -536,9 +536,9 @@ Partial Public Class FrmMain
             dgvScrollBar.Maximum = Me.dgvTagItems.RowCount + 3
             ' The TagManager is replaced, and whatever the old one held is dropped with it.
             mTagMgr = New TagManager(0, (App.Configuration.RescanResetTmr * 1000), (App.Configuration.RFID_ScanTime_Sec * 1000), (App.Configuration.RFID_ScanTime_Sec / 2) * 1000)
-            ' tagViewRW stays True after a reset so that the next tick does not clear again. The
+            ' countWasReset stays True after a reset so that the next tick does not clear again. The
             ' Else branch releases it.
-            tagViewRW = True
+            countWasReset = True
         ElseIf App.Configuration.Time_Reset_Count <= previousTime And
             App.Configuration.Time_Reset_Count <= currentTime And
                 currentTime < previousTime Then
@@ -551,9 +551,9 @@ Partial Public Class FrmMain
             ts_List.Clear()
             dgvScrollBar.Maximum = Me.dgvTagItems.RowCount + 3
             mTagMgr = New TagManager(0, (App.Configuration.RescanResetTmr * 1000), (App.Configuration.RFID_ScanTime_Sec * 1000), (App.Configuration.RFID_ScanTime_Sec / 2) * 1000)
-            tagViewRW = True
+            countWasReset = True
         Else
-            tagViewRW = False
+            countWasReset = False
         End If
 
         App.Configuration.Previous_Time_Interval = Date.Now
@@ -589,7 +589,7 @@ Partial Public Class FrmMain
                 currentMode.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.AutoSet
             Case RFID_AutoSET_STATIC
                 currentMode.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.AutoSet_Statid
-            Case RFID_AutSet_Static_Fast
+            Case RFID_AutoSet_Static_Fast
                 currentMode.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.AutoSet_Static_Fast
             Case RFID_AUTOSET_STATIC_DRM
                 currentMode.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.AutoSet_Static_DRM
@@ -807,7 +807,7 @@ Partial Public Class FrmMain
                                New Object() {MfrCtrl, listTagActivity})
 
             Else
-                Dim tTag As TAG128SHIPPING = Nothing
+                Dim tTag As Tag128Shipping = Nothing
                 ' Tags are handled only while isCoreAuthenticated is True, which
                 ' mCoreClient_AuthenticationChanged sets when the core's last authentication
                 ' response carried no error. Reads arriving before that are dropped without being
@@ -842,7 +842,7 @@ Partial Public Class FrmMain
                         nStep = 1
                         If tagStatus = TagManager.TagStatus.TAG_NEW Then 'Parse the tag and see if we care 
 
-                            tTag = TAG128SHIPPING.TryConvertTagHexToTag128Shipping(ota.EPCTag.GetHexStringFull())
+                            tTag = Tag128Shipping.TryConvertTagHexToTag128Shipping(ota.EPCTag.GetHexStringFull())
 
                             nStep = 2
                             Dim bIsWNT As Boolean = False
@@ -862,11 +862,11 @@ Partial Public Class FrmMain
                                 ' truck and bay cells. It is filled in only after the core
                                 ' replies, so a failed core call leaves a counted row with blanks.
                                 dgvTagItems.Rows.Insert(0, tTag.SeqId, "", "", "")
-                                dgvTagItems.Rows(0).Cells(0).Style.Font = New System.Drawing.Font(FONT_NAME, curTagSIze, FontStyle.Regular)
-                                dgvTagItems.Rows(0).Cells(1).Style.Font = New System.Drawing.Font(FONT_NAME, curTagSIze, FontStyle.Regular)
-                                dgvTagItems.Rows(0).Cells(2).Style.Font = New System.Drawing.Font(FONT_NAME, curTagSIze, FontStyle.Regular)
-                                dgvTagItems.Rows(0).Cells(3).Style.Font = New System.Drawing.Font(FONT_NAME, curTagSIze, FontStyle.Regular)
-                                dgvTagItems.Rows(0).Cells(4).Style.Font = New System.Drawing.Font(FONT_NAME, curTagSIze, FontStyle.Regular)
+                                dgvTagItems.Rows(0).Cells(0).Style.Font = New System.Drawing.Font(FONT_NAME, curTagSize, FontStyle.Regular)
+                                dgvTagItems.Rows(0).Cells(1).Style.Font = New System.Drawing.Font(FONT_NAME, curTagSize, FontStyle.Regular)
+                                dgvTagItems.Rows(0).Cells(2).Style.Font = New System.Drawing.Font(FONT_NAME, curTagSize, FontStyle.Regular)
+                                dgvTagItems.Rows(0).Cells(3).Style.Font = New System.Drawing.Font(FONT_NAME, curTagSize, FontStyle.Regular)
+                                dgvTagItems.Rows(0).Cells(4).Style.Font = New System.Drawing.Font(FONT_NAME, curTagSize, FontStyle.Regular)
 
                                 ' At most one row is removed per insert, which holds the grid at
                                 ' Max_Tags_On_Screen. With a limit of 20, the 21st insert drops
@@ -893,7 +893,7 @@ Partial Public Class FrmMain
                                         ' Row 0 is the row inserted above, because this whole
                                         ' branch runs on the UI thread between the insert and this
                                         ' point.
-                                        Dim rowToAmmend As DataGridViewRow = dgvTagItems.Rows.SharedRow(0)
+                                        Dim rowToAmend As DataGridViewRow = dgvTagItems.Rows.SharedRow(0)
 
                                         AppLogger.LogMsg(LogLevel.Debugging, "TagsObserved: TAG: " & If(tTag.SeqId <> 0, tTag.SeqId, "no info") &
                                                          " DISPLAY VALUES: SKU  " & If(Scan_ObsResponse.SKU <> Nothing, Scan_ObsResponse.SKU, "no info") &
@@ -904,10 +904,10 @@ Partial Public Class FrmMain
                                         ' Only fields the core actually returned replace the blank
                                         ' placeholders. The timestamp cell and lblLastTagInfo are
                                         ' always overwritten.
-                                        If Scan_ObsResponse.SKU IsNot Nothing Then rowToAmmend.Cells(1).Value = Scan_ObsResponse.SKU
-                                        If Scan_ObsResponse.TruckNum IsNot Nothing Then rowToAmmend.Cells(2).Value = Scan_ObsResponse.TruckNum
-                                        If Scan_ObsResponse.Bay IsNot Nothing Then rowToAmmend.Cells(3).Value = Scan_ObsResponse.Bay
-                                        rowToAmmend.Cells(4).Value = Scan_ObsResponse.CurrentTime
+                                        If Scan_ObsResponse.SKU IsNot Nothing Then rowToAmend.Cells(1).Value = Scan_ObsResponse.SKU
+                                        If Scan_ObsResponse.TruckNum IsNot Nothing Then rowToAmend.Cells(2).Value = Scan_ObsResponse.TruckNum
+                                        If Scan_ObsResponse.Bay IsNot Nothing Then rowToAmend.Cells(3).Value = Scan_ObsResponse.Bay
+                                        rowToAmend.Cells(4).Value = Scan_ObsResponse.CurrentTime
                                         lblLastTagInfo.Text = Scan_ObsResponse.CurrentTime
                                     Else
                                         AppLogger.LogMsg(LogLevel.Debugging, "TagsObserved: Call to LogScanObservation did not return a association object")
@@ -924,9 +924,9 @@ Partial Public Class FrmMain
             End If
         Catch ex As Exception
             Dim aMsg As [String] = ""
-            Dim Info1 As String = "no info"
+            Dim firstTagRaw As String = "no info"
             If listTagActivity(0) IsNot Nothing AndAlso listTagActivity(0).EPCTag IsNot Nothing Then
-                Info1 = listTagActivity(0).EPCTag.GetHexStringFull()
+                firstTagRaw = listTagActivity(0).EPCTag.GetHexStringFull()
             End If
 
             Select Case nStep
@@ -954,7 +954,7 @@ Partial Public Class FrmMain
 
             End If
 
-            AppLogger.LogMsg(LogLevel.Exception, "Tag Processing Exception: Information Lost. EX: {0} , STEP: {1}, FirstTagRaw: {2}", ex, aMsg, Info1)
+            AppLogger.LogMsg(LogLevel.Exception, "Tag Processing Exception: Information Lost. EX: {0} , STEP: {1}, FirstTagRaw: {2}", ex, aMsg, firstTagRaw)
 
 
         End Try
