@@ -202,7 +202,6 @@ Partial Public Class FrmMain
         Dim nCurrentY As Double = e.MarginBounds.Top
         Dim strData As String = ""
         Dim MorePagesToPrint As Boolean = nStartingPrintPosition < arList.Count
-        Dim bHasFinished As Boolean = False
 
         ' Print the header 
         If Not mflgPrintInProgress Then
@@ -211,7 +210,6 @@ Partial Public Class FrmMain
             nCurrentY = e.MarginBounds.Top + (nLineCounter * PrintFont.GetHeight(e.Graphics))
             e.Graphics.DrawString(CONST_SCAN_HEADER_ROW, PrintFont, Brushes.Black, nLeftMargin, nCurrentY, New StringFormat())
             mflgPrintInProgress = True
-            bHasFinished = True
             nLineCounter = nLineCounter + 1
         End If
         ' Calculate the number of lines per page. 
@@ -229,16 +227,9 @@ Partial Public Class FrmMain
             e.Graphics.DrawString(strData, PrintFont, Brushes.Black, nLeftMargin, nCurrentY, New StringFormat())
             nLineCounter += 1
             nStartingPrintPosition += 1
-            If bHasFinished Then
-                If nStartingPrintPosition = arList.Count Then
-                    MorePagesToPrint = False
-                    Exit While
-                End If
-            Else
-                If nStartingPrintPosition = arList.Count Then
-                    MorePagesToPrint = False
-                    Exit While
-                End If
+            If nStartingPrintPosition = arList.Count Then
+                MorePagesToPrint = False
+                Exit While
             End If
         End While
         ' If there are more lines, print another page. 
@@ -258,12 +249,11 @@ Partial Public Class FrmMain
             ' The reader is about to be taken down for configuration, so the startup timer must
             ' not report this as a reader error.
             mReaderCanError = False
-            Dim tmpPass As String = App.Configuration.InstalledResourceCode
             Dim passwordAccepted As Boolean
             Dim cancelled As Boolean = False
             ' The return value is True only on a password match. Any other result, including a
             ' cancelled dialog, leaves the method here.
-            passwordAccepted = CheckPasswordEntry(tmpPass, cancelled)
+            passwordAccepted = CheckPasswordEntry(App.Configuration.InstalledResourceCode, cancelled)
             If passwordAccepted = False Then
                 Exit Sub
             End If
@@ -923,7 +913,7 @@ Partial Public Class FrmMain
 
             End If
         Catch ex As Exception
-            Dim aMsg As [String] = ""
+            Dim aMsg As String = ""
             Dim firstTagRaw As String = "no info"
             If listTagActivity(0) IsNot Nothing AndAlso listTagActivity(0).EPCTag IsNot Nothing Then
                 firstTagRaw = listTagActivity(0).EPCTag.GetHexStringFull()
@@ -1027,7 +1017,7 @@ Partial Public Class FrmMain
                 ' A missing response is replaced with a locally built one so that the logging and
                 ' label code below always has an object.
                 If e Is Nothing Then 'This situation has raised questions
-                    e = New CoreAuthResponse(CType(255, ErrorCode), "ALERT: Core Client Authentication didn't contain a response object. No problem.")
+                    e = New CoreAuthResponse(ErrorCode.NoResponse, "ALERT: Core Client Authentication didn't contain a response object. No problem.")
                 End If
 
                 AppLogger.LogMsg(LogLevel.Debugging, "AuthenticationChanged.  AuthOp: IsAuthenticated = {0}",
